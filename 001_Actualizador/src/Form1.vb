@@ -11,9 +11,9 @@ Public Class Form1
     'Solo redefinir la variable nombre de exe.  (Con extension y que tenga el mismo nombre del programa)
     Dim NombreExe As String = "Installer_TELVINO.msi" 'Variable a definir
     'Servidor
-    Dim Servidor As String = "ftp://ftp.updates.example/TELVINO/"
-    Dim Usuario As String = "updater@updates.example"
-    Dim Password As String = "<FTP_PASSWORD>"
+    Dim Servidor As String = My.Settings.Servidor
+    Dim Usuario As String = My.Settings.Usuario
+    Dim Password As String = My.Settings.Password
     'Variables requeridas
     Dim SizeFTP As Integer
     Dim DirWeb As String
@@ -289,7 +289,7 @@ Public Class Form1
             'Retorno de carpeta
             DirLoc = ""
             For Each Carpetas As String In My.Computer.FileSystem.GetDirectories(Ruta_APP, FileIO.SearchOption.SearchTopLevelOnly, "*" & Apps & "_V_*")
-                DirLoc = Mid(Carpetas, 8, Len(Carpetas))
+                DirLoc = Path.GetFileName(Carpetas)
             Next
             Return ""
         Catch ex As Exception
@@ -351,7 +351,7 @@ Public Class Form1
     End Function
 
     Public Function ConexionInternet() As Boolean
-        Dim request As WebRequest = WebRequest.Create(New Uri("https://www.google.com/"))
+        Dim request As WebRequest = WebRequest.Create(New Uri(My.Settings.UrlInternet))
         Try
             request.GetResponse().Close()
             request = Nothing
