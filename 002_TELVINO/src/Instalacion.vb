@@ -42,7 +42,7 @@ Module Instalacion
             BorrarSP_Existencias()
             BorrarVistaPermSaint()
             BorrarFN_SoloNum()
-            BorrarSP_SOLDANEX_PROXCORREL()
+            BorrarSP_DMX_PROXCORREL()
 
             ProgressBar.Value = 40
             Label.Refresh()
@@ -53,7 +53,7 @@ Module Instalacion
             CrearSP_Existencias()
             CrearVistaPermSaint()
             CrearFN_SoloNum()
-            CrearSP_SOLDANEX_PROXCORREL()
+            CrearSP_DMX_PROXCORREL()
 
             ProgressBar.Value = 50
             Label.Refresh()
@@ -127,6 +127,109 @@ Module Instalacion
     End Sub
 
     ''' <summary>
+    ''' Creates the folder of the report files and, inside it, the folder of the mail attachments.
+    ''' Existing folders and their files are kept.
+    ''' </summary>
+    Public Sub CrearDierctDllReport()
+        Try
+            My.Computer.FileSystem.CreateDirectory(RutReportes)
+            My.Computer.FileSystem.CreateDirectory(RutReportEmail)
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error al crear directorio de reportes", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Creates, in the add-on's own database, the register of the users and stations that installed
+    ''' TELVINO, only when it is missing.
+    ''' </summary>
+    Public Sub CrearTablaReg()
+        Conexion()
+        Dim sQuery As String = "USE TELVINO
+                 IF OBJECT_ID (N'dbo.TELVINOReg', N'U') IS NULL
+                 CREATE TABLE TELVINOReg(
+                 ID INT IDENTITY(1,1) PRIMARY KEY NOT NULL,
+                 CodUsua VARCHAR(20),
+                 Estacion VARCHAR(60),
+                 IdVersion INT,
+                 FechaR DATETIME)"
+        Dim cmd As New SqlClient.SqlCommand(sQuery, cnn)
+        Try
+            cmd.ExecuteNonQuery()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error al Crear Tabla de registro", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If cnn.State = ConnectionState.Open Then
+                cnn.Close()
+            End If
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Records the current user on this station with the running version, e.g. "1.2.5" as 125. A
+    ''' pair already registered only gets the new version and date.
+    ''' </summary>
+    Public Sub InsertarRegUserSOLDANEX()
+        Dim IdVer As Integer = CInt(Replace(IdVersion, ".", ""))
+        Conexion()
+        Dim sQuery As String = "USE TELVINO
+                  MERGE TELVINOReg A
+                  USING (SELECT @CodUsua AS CodUsua, @Estacion AS Estacion) AS B ON B.CodUsua = A.CodUsua AND B.Estacion = A.Estacion
+                  WHEN MATCHED THEN
+                  UPDATE SET IdVersion = @IdVersion, FechaR = GETDATE()
+                  WHEN NOT MATCHED THEN
+                  INSERT (CodUsua,Estacion,IdVersion,FechaR) VALUES (@CodUsua,@Estacion,@IdVersion,GETDATE());"
+        Dim cmd As New SqlClient.SqlCommand(sQuery, cnn)
+        cmd.Parameters.AddWithValue("@CodUsua", If(My.Settings.CodUsua, ""))
+        cmd.Parameters.AddWithValue("@Estacion", If(Estacion, ""))
+        cmd.Parameters.AddWithValue("@IdVersion", IdVer)
+        Try
+            cmd.ExecuteNonQuery()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error al Insertar registro de usuario", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If cnn.State = ConnectionState.Open Then
+                cnn.Close()
+            End If
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Brings the accounting database up to what this version draws from it: the counters of
+    ''' SACORRELSIS that SP_DMX_PROXCORREL issues, for the branch in SACONF. PrxDocLote numbers the
+    ''' batches, and each prefix of TELVINOConfig row 1 numbers its documents. A missing counter
+    ''' starts at 1; an existing one keeps its value.
+    ''' </summary>
+    Public Sub CajaDeActualizaciones()
+        Conexion()
+        Dim sQuery As String = "DECLARE @CODSUCU VARCHAR(10)
+        SET @CODSUCU=(SELECT TOP 1 CodSucu FROM SACONF)
+        INSERT INTO SACORRELSIS (CodSucu,FieldName,ValueInt)
+        SELECT @CODSUCU,F.FieldName,1 FROM (
+            SELECT 'PrxDocLote' FieldName
+            UNION SELECT PrxFacCont FROM TELVINOConfig WHERE IdConf=1
+            UNION SELECT PrxFacConF FROM TELVINOConfig WHERE IdConf=1
+            UNION SELECT PrxFacExpo FROM TELVINOConfig WHERE IdConf=1
+            UNION SELECT PrxFacInte FROM TELVINOConfig WHERE IdConf=1
+            UNION SELECT PrxFacGobi FROM TELVINOConfig WHERE IdConf=1
+            UNION SELECT PrxFacRegE FROM TELVINOConfig WHERE IdConf=1
+            UNION SELECT PrxFacNotE FROM TELVINOConfig WHERE IdConf=1
+            UNION SELECT PrxFacPedi FROM TELVINOConfig WHERE IdConf=1
+            UNION SELECT PrxFacPres FROM TELVINOConfig WHERE IdConf=1) F
+        WHERE NOT EXISTS(SELECT * FROM SACORRELSIS WHERE CodSucu=@CODSUCU AND FieldName=F.FieldName);"
+        Dim cmd As New SqlClient.SqlCommand(sQuery, cnn)
+        Try
+            cmd.ExecuteNonQuery()
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error al actualizar correlativos", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If cnn.State = ConnectionState.Open Then
+                cnn.Close()
+            End If
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Deletes sibling TELVINO_V_ folders of lower versions, but only when the current version's folder
     ''' exists.
     ''' </summary>
@@ -138,11 +241,13 @@ Module Instalacion
             numero_de_version = CInt(Replace(IdVersion, ".", ""))
             carpetas = ""
 
-            If System.IO.Directory.Exists("C:\SOLDANEX\TELVINO_V_" & IdVersion) Then
-                For Each a In My.Computer.FileSystem.GetDirectories("C:\SOLDANEX\", FileIO.SearchOption.SearchTopLevelOnly, "*TELVINO_V_*")
+            If System.IO.Directory.Exists(Directorio & "\TELVINO_V_" & IdVersion) Then
+                For Each a In My.Computer.FileSystem.GetDirectories(Directorio, FileIO.SearchOption.SearchTopLevelOnly, "*TELVINO_V_*")
 
-                    For x = 0 To a.Length - 1
-                        numero = a.Chars(x)
+                    ' Only the folder's own name is scanned: under Mono the listing gives the full path.
+                    Dim nombre As String = IO.Path.GetFileName(a)
+                    For x = 0 To nombre.Length - 1
+                        numero = nombre.Chars(x)
 
                         If numero <> "" Then
                             If IsNumeric(numero) Then
