@@ -135,7 +135,7 @@ Module TipoDoc_Factura
                    [Costo]=[Costo]+" & Costo & "
             WHERE (CodProd='" & CodItem & "') AND (Periodo=@PERIODO);
             SET @NUMERRORS=@NUMERRORS+@@ERROR;
-        EXEC SP_GMD_ACT_EXISTENCIAS @CODSUCU,'" & CodItem & "','" & CodUbicIt & "',-" & Cantidad & "," & EsUnid & ",@FECHACORTA;
+        EXEC SP_ALMEDOR_ACT_EXISTENCIAS @CODSUCU,'" & CodItem & "','" & CodUbicIt & "',-" & Cantidad & "," & EsUnid & ",@FECHACORTA;
         SET @NUMERRORS=@NUMERRORS+@@ERROR;
 "
                     Else
