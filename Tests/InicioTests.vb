@@ -1,0 +1,75 @@
+''' <summary>
+''' TELVINO's start (Form5) and the rules it rests on, without SQL Server. Form5 is the program's
+''' default instance, as Form10's Closing finds it.
+''' </summary>
+Public Class InicioTests
+    Private Const Dmx As String = "C:/DMX/"
+
+    Private Shared Sub EscribirConexiones(ParamArray Filas() As String)
+        IO.Directory.CreateDirectory(Dmx)
+        Dim Lineas = {"Descrip|DesIstan|DesBD|Usuario|Pass|CadConex|Pais|App|Status"}.Concat(Filas)
+        IO.File.WriteAllText(Dmx & "ConexApp.dll", String.Join(Environment.NewLine,
+            Lineas.Select(Function(L) String.Join("|", L.Split("|"c).Select(Function(C) TELVINO.Encriptacion.Encriptar(C))))))
+    End Sub
+
+    <Fact>
+    Public Sub Inicio_FijaLaVersionBorraLasAnterioresYCreaElArchivoDeConexiones()
+        For Each Carpeta In {"TELVINO_V_1.2.4", "TELVINO_V_1.2.5"}
+            IO.Directory.CreateDirectory(Dmx & Carpeta)
+        Next
+        IO.File.Delete(Dmx & "ConexApp.dll")
+        TELVINO.Conex.ConxSQL = "Data Source=anterior"
+        Dim Principal = TELVINO.My.MyProject.Forms.Form5
+        Principal.Show()
+        Assert.Equal("1.2.5", TELVINO.Conex.IdVersion)
+        Assert.False(IO.Directory.Exists(Dmx & "TELVINO_V_1.2.4"))
+        Assert.True(IO.Directory.Exists(Dmx & "TELVINO_V_1.2.5"))
+        Dim Conexiones = TELVINO.Conex.MostrarConexiones()
+        Assert.Equal(9, Conexiones.Columns.Count)
+        Assert.Equal(0, Conexiones.Rows.Count)
+        Assert.Null(TELVINO.Conex.ConxSQL)
+        Principal.Close()
+    End Sub
+
+    <Fact>
+    Public Sub CadConexDLL_SinArchivoOSinFilaActivaDevuelveNothingYBorraConxSQL()
+        Using F As New Form
+            IO.File.Delete(Dmx & "ConexApp.dll")
+            TELVINO.Conex.ConxSQL = "Data Source=anterior"
+            Assert.Null(TELVINO.Conex.CadConexDLL(F))
+            Assert.Null(TELVINO.Conex.ConxSQL)
+            EscribirConexiones("Empresa|127.0.0.1,1|EMPRESA|sa|clave|Data Source=127.0.0.1,1; initial catalog = EMPRESA; user id =sa; password =clave|Venezuela|TELVINO|0")
+            TELVINO.Conex.ConxSQL = "Data Source=anterior"
+            Assert.Null(TELVINO.Conex.CadConexDLL(F))
+            Assert.Null(TELVINO.Conex.ConxSQL)
+            Assert.Null(TELVINO.My.Settings.ConxSQL)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Botones_AbrenLosDocumentosLaConexionYLasConexionesGuardadas()
+        Dim Principal = TELVINO.My.MyProject.Forms.Form5
+        Dim Errores As New List(Of String)
+        Dim Anotar As Threading.ThreadExceptionEventHandler = Sub(s, e) Errores.Add(e.Exception.Message)
+        AddHandler Application.ThreadException, Anotar
+        Try
+            Using D As New Dialogos()
+                Principal.Show()
+                Principal.Button1.PerformClick()
+                Dim Documentos = TELVINO.My.MyProject.Forms.Form10
+                Assert.Contains("Sin conexión a base de datos", D.Textos)
+                Assert.True(Documentos.Visible)
+                Assert.False(Principal.Visible)
+                Documentos.Close()
+                Assert.True(Principal.Visible)
+                Principal.Button2.PerformClick()
+                Principal.Button3.PerformClick()
+                Assert.Contains("Form2", D.Textos)
+                Assert.Contains("Form3", D.Textos)
+            End Using
+        Finally
+            RemoveHandler Application.ThreadException, Anotar
+            Principal.Close()
+        End Try
+    End Sub
+End Class
