@@ -5,13 +5,6 @@
 Public Class InicioTests
     Private Const Dmx As String = "C:/DMX/"
 
-    Private Shared Sub EscribirConexiones(ParamArray Filas() As String)
-        IO.Directory.CreateDirectory(Dmx)
-        Dim Lineas = {"Descrip|DesIstan|DesBD|Usuario|Pass|CadConex|Pais|App|Status"}.Concat(Filas)
-        IO.File.WriteAllText(Dmx & "ConexApp.dll", String.Join(Environment.NewLine,
-            Lineas.Select(Function(L) String.Join("|", L.Split("|"c).Select(Function(C) TELVINO.Encriptacion.Encriptar(C))))))
-    End Sub
-
     <Fact>
     Public Sub Inicio_FijaLaVersionBorraLasAnterioresYCreaElArchivoDeConexiones()
         For Each Carpeta In {"TELVINO_V_1.2.4", "TELVINO_V_1.2.5"}
@@ -38,7 +31,10 @@ Public Class InicioTests
             TELVINO.Conex.ConxSQL = "Data Source=anterior"
             Assert.Null(TELVINO.Conex.CadConexDLL(F))
             Assert.Null(TELVINO.Conex.ConxSQL)
-            EscribirConexiones("Empresa|127.0.0.1,1|EMPRESA|sa|clave|Data Source=127.0.0.1,1; initial catalog = EMPRESA; user id =sa; password =clave|Venezuela|TELVINO|0")
+            TELVINO.Conex.CrearDirectorioConexiones()
+            Dim Conexiones = TELVINO.Conex.MostrarConexiones()
+            Conexiones.Rows.Add("Empresa", "127.0.0.1,1", "EMPRESA", "sa", "clave", "Data Source=127.0.0.1,1; initial catalog = EMPRESA; user id =sa; password =clave", "Venezuela", "TELVINO", "0")
+            TELVINO.Conex.GuardarTablaEnTxT(Conexiones)
             TELVINO.Conex.ConxSQL = "Data Source=anterior"
             Assert.Null(TELVINO.Conex.CadConexDLL(F))
             Assert.Null(TELVINO.Conex.ConxSQL)
