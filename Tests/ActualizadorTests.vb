@@ -60,6 +60,7 @@ Public Class ActualizadorTests
         Assert.Contains("TargetPath=C:\DMX\TELVINO_V_1.2.6\TELVINO.exe", File.ReadAllText("C:/Users/" & Environment.UserName & "/Desktop/TELVINO.lnk"))
         Assert.True(F.IsDisposed)
         Assert.True(Esperar(Function() File.Exists("arrancado.txt")))
+        Assert.Equal(Path.GetFullPath(Nueva), File.ReadAllText("arrancado.txt"))
     End Sub
 
     <Fact>

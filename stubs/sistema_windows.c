@@ -8,7 +8,9 @@
  *   C:\DMX\ConexApp.dll is the file C:/DMX/ConexApp.dll under the working directory for all calls.
  * - When Mono starts a program it drops the drive letter instead (C:\DMX\x.exe becomes
  *   /DMX/x.exe): a path from the root that is not found is looked for once more under the
- *   working directory's C: folder.
+ *   working directory's C: folder. The started program's arguments keep their backslashes, and
+ *   Mono, started with C:\DMX\x.exe, takes the working directory for the program's own folder:
+ *   an argument that is a Windows path (a drive letter, a colon, a backslash) goes on with slashes.
  * - Windows opens an address started like a program (Process.Start("http://...")) in the
  *   browser; Mono's own way there never starts one, so such an address counts as a program here
  *   and runs as the desktop's browser: xdg-open, found on PATH.
@@ -16,6 +18,7 @@
  */
 #define _GNU_SOURCE
 #include <dirent.h>
+#include <ctype.h>
 #include <dlfcn.h>
 #include <errno.h>
 #include <fcntl.h>
@@ -122,7 +125,15 @@ int execve(const char *p, char *const argv[], char *const envp[])
         char *navegador[] = {"xdg-open", (char *) d, NULL};
         return execvpe("xdg-open", navegador, envp);
     }
-    return real(p, argv, envp);
+    size_t n = 0, t = 1;
+    while (argv[n] != NULL) t += strlen(argv[n++]) + 1;
+    char *a[n + 1], b[t], *q = b;
+    for (size_t i = 0; i < n; q += strlen(q) + 1, i++) {
+        a[i] = strcpy(q, argv[i]);
+        if (isalpha((unsigned char) q[0]) && q[1] == ':' && q[2] == '\\') ruta(q, q);
+    }
+    a[n] = NULL;
+    return real(p, a, envp);
 }
 
 #define UNA_RUTA(tipo, nombre, ...) \
