@@ -9,14 +9,21 @@ Public Class CorreoReportesTests
     Public Sub New()
         TELVINO.Correo.EnvEmail = 1
         TELVINO.Reportes.ImpReport = 1
+        Directory.CreateDirectory("C:/DMX/Reportes")
+        File.WriteAllText("C:/DMX/Reportes/Factura.rpt", "")
+        File.WriteAllText("C:/DMX/Reportes/Ventas.rpt", "")
     End Sub
+
+    Private Shared Function Correos() As IEnumerable(Of String)
+        Return Directory.GetFiles(Path.Combine(Carpeta, "correo", "new")).Select(Function(f) File.ReadAllText(f))
+    End Function
 
     <Fact>
     Public Sub EnviarCorreoFormatoVentas_EnviaElPdfAdjunto()
         Dim L As New Label
         TELVINO.Documentos.EnviarCorreoFormatoVentas("Factura", "t5@ejemplo.com", "123", "A0001", "A", L)
         Assert.Equal("Correos procesados...", L.Text)
-        Dim Correo = Directory.GetFiles(Path.Combine(Carpeta, "correo", "new")).Select(Function(f) File.ReadAllText(f)).Single(Function(t) t.Contains("To: t5@ejemplo.com"))
+        Dim Correo = Correos().Single(Function(t) t.Contains("To: t5@ejemplo.com"))
         Assert.Contains("filename=""Factura Nro A0001.pdf""", Correo)
         Assert.Contains("JVBERi0", Correo) ' "%PDF-" in base64: the attachment is a PDF
     End Sub
@@ -34,6 +41,15 @@ Public Class CorreoReportesTests
         End Try
         Assert.False(String.IsNullOrEmpty(TELVINO.Correo.RespCorreo))
         Assert.StartsWith("Error al enviar reporte..." & vbCrLf & TELVINO.Correo.RespCorreo & vbCrLf, L.Text)
+    End Sub
+
+    <Fact>
+    Public Sub EnviarCorreoFormatoVentas_SinArchivoDeReporteNoEnviaNada()
+        Dim L As New Label
+        TELVINO.Documentos.EnviarCorreoFormatoVentas("Nota de entrega", "t5.sinreporte@ejemplo.com", "502", "00000078", "C", L)
+        Assert.StartsWith("Error al enviar reporte...", L.Text)
+        Assert.Contains("Nota de entrega.rpt", L.Text)
+        Assert.DoesNotContain(Correos(), Function(t) t.Contains("To: t5.sinreporte@ejemplo.com"))
     End Sub
 
     <Fact>

@@ -1,8 +1,10 @@
 ''' <summary>
 ''' Stand-in for the report engine (a renderer that can't be had here), compiled into TELVINO for
-''' ImprimirRPT. It does not read the report file: ExportarPdf writes a small valid one-page PDF whose
-''' lines name the report, the record selection and the destination. The printer is a device, so
-''' Imprimir writes that PDF as a spool file into Directorio &amp; "\Impresora\" &amp; printer name &amp; "\"
+''' ImprimirRPT. Like the engine, it loads the report file first and fails with FileNotFoundException
+''' naming the path when it is missing, before anything is written; it reads nothing from that file:
+''' ExportarPdf writes a small valid one-page PDF whose lines name the report, the record selection
+''' and the destination. The printer is a device, so Imprimir writes that PDF as a spool file into
+''' Directorio &amp; "\Impresora\" &amp; printer name &amp; "\"
 ''' (under a test run, C:/DMX/Impresora/name/ in the working directory).
 ''' </summary>
 Public Class MotorReportes
@@ -12,6 +14,7 @@ Public Class MotorReportes
     Public Sub New(ByVal Reporte As String, ByVal Seleccion As String)
         Me.Reporte = Reporte
         Me.Seleccion = Seleccion
+        If Not System.IO.File.Exists(Reporte) Then Throw New System.IO.FileNotFoundException("No se encontró el reporte " & Reporte, Reporte)
     End Sub
 
     ''' <summary>
