@@ -17,8 +17,8 @@
  * Build: gcc -shared -fPIC -o stubs/sistema_windows.so stubs/sistema_windows.c -ldl
  */
 #define _GNU_SOURCE
-#include <dirent.h>
 #include <ctype.h>
+#include <dirent.h>
 #include <dlfcn.h>
 #include <errno.h>
 #include <fcntl.h>
