@@ -64,6 +64,32 @@ Public Class ActualizadorTests
     End Sub
 
     <Fact>
+    Public Sub Actualizar_DescargaFallidaMuestraElErrorYNoCreaElAccesoDirecto()
+        Crear(Web & "/TELVINO_V_1.2.6", "Nuevo.dll=nuevo", "Sub/Otro.dll=otro")
+        Crear(Local & "TELVINO_V_1.2.4", "Comun.dll=local")
+        Dim Acceso = "C:/Users/" & Environment.UserName & "/Desktop/TELVINO.lnk"
+        File.Delete(Acceso)
+        Using D As New Dialogos(DialogResult.Yes), F As New Actualizador.Form1
+            F.Show()
+            F.Actualizar()
+            Assert.StartsWith("Error descargando archivos", F.Texto2.Text)
+        End Using
+        Assert.False(File.Exists(Acceso))
+    End Sub
+
+    <Fact>
+    Public Sub Actualizar_OtroClicMientrasTrabajaNoFalla()
+        Using F As New Actualizador.Form1
+            Clic(F.Label1)
+            Clic(F.Label1)
+            Assert.True(Esperar(Function()
+                                    Application.DoEvents()
+                                    Return Not F.BackgroundWorker1.IsBusy
+                                End Function))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Actualizar_SinVersionNuevaNoDescargaNada()
         Crear(Web & "/TELVINO_V_1.2.6", "Nuevo.dll=nuevo")
         Crear(Local & "TELVINO_V_1.2.6", "Comun.dll=local")

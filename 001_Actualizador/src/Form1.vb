@@ -29,7 +29,7 @@ Public Class Form1
     Private Sub Label1_Click(sender As Object, e As EventArgs) Handles Label1.Click
         My.Computer.Audio.Play(My.Resources.Windows_Navigation_Start, AudioPlayMode.Background)
 
-        BackgroundWorker1.RunWorkerAsync()
+        If Not BackgroundWorker1.IsBusy Then BackgroundWorker1.RunWorkerAsync()
 
     End Sub
 
@@ -78,19 +78,21 @@ Public Class Form1
                         CerrarEjecAct(Apps) 'Cierra ejecutable activo
 
                         Dim Resultado3 As String = CargarArchivos(RutaWeb, RutaLoc, RutaDes)
-                        'Genera accesos directos de la aplicacion o crea soporte para aplicacion quien busque.
-
-                        'Crea acceso directo
-                        CrearAccesoD(RutaDes)
-
                         If Resultado3 = "" Then 'Si no hay  error 
-                            GuardarLog(RutaDes) 'Gurda log                       
+                            'Genera accesos directos de la aplicacion o crea soporte para aplicacion quien busque.
 
-                            Me.Close() 'cierra la app
+                            'Crea acceso directo
+                            CrearAccesoD(RutaDes)
+
+                            GuardarLog(RutaDes) 'Gurda log                       
 
                             'Ejecuta la App descargada!
                             Process.Start(RutaDes & Apps & ".exe")
 
+                            Me.Close() 'cierra la app
+
+                        Else
+                            Throw New ArgumentException(Resultado3)
                         End If
                     End If
                 Else
@@ -264,6 +266,7 @@ Public Class Form1
                 DT.Rows.Add(name)
                 name = reader.ReadLine()
             End While
+            reader.Close()
 
             DirWeb = ""
             'Recorrido datatable para encontrar los objetos
