@@ -22,6 +22,15 @@ Public Class InicioTests
         Assert.Equal(0, Conexiones.Rows.Count)
         Assert.Null(TELVINO.Conex.ConxSQL)
         Principal.Close()
+        ' A version with a two-digit part keeps its own folder and removes the lower ones.
+        For Each Carpeta In {"TELVINO_V_1.9.9", "TELVINO_V_1.10.2"}
+            IO.Directory.CreateDirectory(Dmx & Carpeta)
+        Next
+        TELVINO.Conex.IdVersion = "1.10.2"
+        TELVINO.Instalacion.Eliminar_Directorios_Versiones_Ant()
+        TELVINO.Conex.IdVersion = "1.2.5"
+        Assert.False(IO.Directory.Exists(Dmx & "TELVINO_V_1.9.9"))
+        Assert.True(IO.Directory.Exists(Dmx & "TELVINO_V_1.10.2"))
     End Sub
 
     <Fact>

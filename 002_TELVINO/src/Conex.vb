@@ -23,8 +23,8 @@ Module Conex
     Public Txt_Conex As String
     ''' <summary>
     ''' Keeps at most the first 10 characters of the machine name, e.g. "CONTABILIDAD01" becomes
-    ''' "CONTABILID". InsertarRegInstal compares this shortened value with the SQL Server machine
-    ''' name.
+    ''' "CONTABILID". InsertarRegInstal compares the full machine name, not this shortened value,
+    ''' with the SQL Server machine name.
     ''' </summary>
     Public Estacion As String = Trim(Mid(My.Computer.Name, 1, 10))
     Public PaisAct As String
@@ -475,7 +475,7 @@ Module Conex
         Dim NombreServidor As String = NombreServSQL()
         Conexion()
         ' A new station is inserted with Estatus 0. A known station is set to 1 and has its IP and
-        ' EsServidor refreshed. EsServidor is 1 only when the station name equals the server
+        ' EsServidor refreshed. EsServidor is 1 only when this machine's full name equals the server
         ' machine name.
         Dim sQuery As String = "USE TELVINO
 				  DECLARE @NOMSERV AS VARCHAR(40)
@@ -483,7 +483,7 @@ Module Conex
 				  DECLARE @ESSERVID AS VARCHAR(1)
 				  SET @NOMESTA= @Estacion
 				  SET @NOMSERV= @Servidor
-				  IF @NOMSERV=@NOMESTA 
+				  IF @NOMSERV=@NombreEquipo 
 				  BEGIN
 				  SET @ESSERVID='1'
 				  END
@@ -501,6 +501,7 @@ Module Conex
         Dim cmd As New SqlCommand(sQuery, cnn)
         cmd.Parameters.AddWithValue("@Estacion", If(Estacion, ""))
         cmd.Parameters.AddWithValue("@Servidor", If(NombreServidor, ""))
+        cmd.Parameters.AddWithValue("@NombreEquipo", My.Computer.Name)
         cmd.Parameters.AddWithValue("@IP", If(Email_Installer.MiIp(), ""))
         Try
             cmd.ExecuteNonQuery()
@@ -539,6 +540,10 @@ Module Conex
         Catch ex As Exception
             MsgBox("Error al ejecutar Query Mostrar Instal", vbInformation, "Alerta de comando")
             Return Nothing
+        Finally
+            If cnn.State = ConnectionState.Open Then
+                cnn.Close()
+            End If
         End Try
     End Function
     Public Function MostrarSaconf() As DataTable
@@ -608,39 +613,47 @@ Module Conex
         Dim sQuery As String
         sQuery = "SELECT MesCurso FROM SACONF"
         Dim cmd As New SqlCommand(sQuery, cnn)
-        Dim dr As SqlDataReader = cmd.ExecuteReader()
-        If dr.Read() Then
-            Dim MesBase As String = dr("MesCurso").ToString
-            Dim Ano As String = Mid(MesBase, 1, 4)
-            Dim Mes As String = Mid(MesBase, 5, 2)
-            If Mes = "01" Then
-                Mes = "ENERO"
-            ElseIf Mes = "02" Then
-                Mes = "FEBRERO"
-            ElseIf Mes = "03" Then
-                Mes = "MARZO"
-            ElseIf Mes = "04" Then
-                Mes = "ABRIL"
-            ElseIf Mes = "05" Then
-                Mes = "MAYO"
-            ElseIf Mes = "06" Then
-                Mes = "JUNIO"
-            ElseIf Mes = "07" Then
-                Mes = "JULIO"
-            ElseIf Mes = "08" Then
-                Mes = "AGOSTO"
-            ElseIf Mes = "09" Then
-                Mes = "SEPTIEMBRE"
-            ElseIf Mes = "10" Then
-                Mes = "OCTUBRE"
-            ElseIf Mes = "11" Then
-                Mes = "NOVIEMBRE"
-            ElseIf Mes = "12" Then
-                Mes = "DICIEMBRE"
+        Try
+            Dim dr As SqlDataReader = cmd.ExecuteReader()
+            If dr.Read() Then
+                Dim MesBase As String = dr("MesCurso").ToString
+                Dim Ano As String = Mid(MesBase, 1, 4)
+                Dim Mes As String = Mid(MesBase, 5, 2)
+                If Mes = "01" Then
+                    Mes = "ENERO"
+                ElseIf Mes = "02" Then
+                    Mes = "FEBRERO"
+                ElseIf Mes = "03" Then
+                    Mes = "MARZO"
+                ElseIf Mes = "04" Then
+                    Mes = "ABRIL"
+                ElseIf Mes = "05" Then
+                    Mes = "MAYO"
+                ElseIf Mes = "06" Then
+                    Mes = "JUNIO"
+                ElseIf Mes = "07" Then
+                    Mes = "JULIO"
+                ElseIf Mes = "08" Then
+                    Mes = "AGOSTO"
+                ElseIf Mes = "09" Then
+                    Mes = "SEPTIEMBRE"
+                ElseIf Mes = "10" Then
+                    Mes = "OCTUBRE"
+                ElseIf Mes = "11" Then
+                    Mes = "NOVIEMBRE"
+                ElseIf Mes = "12" Then
+                    Mes = "DICIEMBRE"
+                End If
+                My.Settings.MesCurso = MesBase
+                My.Settings.Save()
             End If
-            My.Settings.MesCurso = MesBase
-            My.Settings.Save()
-        End If
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, "Error al consultar mes en curso", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            If cnn.State = ConnectionState.Open Then
+                cnn.Close()
+            End If
+        End Try
     End Sub
     ''' <summary>
     ''' Takes the first row with Status "1" and saves its description and country to the settings.

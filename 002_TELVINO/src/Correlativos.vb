@@ -174,12 +174,12 @@ EXEC (@QUERY)"
         Try
             Dim lector6 As SqlDataReader = vComando1.ExecuteReader()
             If lector6.Read() Then
-                DOCNUM = lector6("NumeroD")
+                DOCNUM = lector6("NumeroD").ToString
             End If
-            ' An empty result falls back to a value built from the current time rather than a
-            ' counter number.
+            ' An empty or NULL result (no counter row for the branch) falls back to a value built
+            ' from the current time rather than a counter number.
             If DOCNUM = "" Then
-                DOCNUM = Format(Now, "yyMMddmmss")
+                DOCNUM = Format(Now, "yyMMddHHmmss")
             End If
             Return DOCNUM
         Catch ex As Exception
@@ -227,6 +227,8 @@ EXEC (@QUERY)"
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error al mostrar SACORRELSIS", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return Nothing
+        Finally
+            If cnn.State = ConnectionState.Open Then cnn.Close()
         End Try
     End Function
     ''' <summary>

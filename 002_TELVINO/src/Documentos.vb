@@ -181,7 +181,7 @@ BEGIN
     FROM (SELECT SUM(EXISTEN)  AS EXISTEN, 
                  SUM(EXUNIDAD) AS EXUNIDAD 
             FROM SAEXIS WITH (NOLOCK)
-           WHERE (CODSUCU=@CODSUCU) AND (CODPROD=@CODPROD)) AS EX 
+           WHERE (CODPROD=@CODPROD)) AS EX 
    WHERE (CodProd=@CodProd);
 END;"
         Dim Query As New SqlClient.SqlCommand(QuerySql, cnn)
@@ -282,6 +282,8 @@ END;"
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error al mostrar SACLILOT", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return Nothing
+        Finally
+            If cnn.State = ConnectionState.Open Then cnn.Close()
         End Try
     End Function
     Public Sub InsertarDocFacL(ByRef NumeroDL_F As String, TipoFac_F As String, Descrip_F As String, CodFacL_F As String, CodVend_F As String,
@@ -322,10 +324,10 @@ END;"
         ' Takes the digits of each NroCtrol, drops leading zeros and adds one to the largest, so
         ' 'A-000123' gives 123 and 124 is returned. A value made only of zeros makes PATINDEX
         ' return 0, so STUFF gets a length of -1 and returns NULL, which ISNULL turns into 0.
-        ' FN_SoloNum_DMX must exist before this runs.
+        ' An empty SAFACT gives 1. FN_SoloNum_DMX must exist before this runs.
         Dim QuerySql = "SELECT 
-MAX(CONVERT(NUMERIC(38,0),
-ISNULL(STUFF(DBO.FN_SoloNum_DMX(ISNULL(NroCtrol,0)), 1, PATINDEX('%[^0]%', DBO.FN_SoloNum_DMX(ISNULL(NroCtrol,0))) - 1, ''),0)))+1 NroCtrol
+ISNULL(MAX(CONVERT(NUMERIC(38,0),
+ISNULL(STUFF(DBO.FN_SoloNum_DMX(ISNULL(NroCtrol,0)), 1, PATINDEX('%[^0]%', DBO.FN_SoloNum_DMX(ISNULL(NroCtrol,0))) - 1, ''),0))),0)+1 NroCtrol
 FROM SAFACT WITH (NOLOCK) "
         Dim Query As New SqlClient.SqlCommand(QuerySql, cnn)
         Dim Result As String = ""

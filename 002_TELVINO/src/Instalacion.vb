@@ -256,10 +256,10 @@ Module Instalacion
                         End If
 
                     Next
-                    ' Only the first three digits of the folder path count: TELVINO_V_1.2.3 gives 123,
+                    ' All digits of the folder name count, as in the version: TELVINO_V_1.2.3 gives 123,
                     ' which is removed when below 125. A folder without digits makes CInt fail and
                     ' ends the whole loop.
-                    If CInt(Mid(carpetas, 1, 3)) < numero_de_version Then
+                    If CInt(carpetas) < numero_de_version Then
                         My.Computer.FileSystem.DeleteDirectory(a, FileIO.DeleteDirectoryOption.DeleteAllContents)
                     End If
                     carpetas = ""

@@ -198,7 +198,7 @@ Module Maestro_FactLote
                             VALUES(@CodFacL" & p & ",@EsServ" & p & ",@EsUnid" & p & ",@CodItem" & p & ",@Cantidad" & p & ",@Precio" & p & ",@EsExento" & p & ",@EsMonedaRef" & p & ",
                                    @PrecioFactor" & p & ",@Descto" & p & ",@CodTaxs" & p & ",@CodClie" & p & ",@UsaServ" & p & ",@CodMeca" & p & ")
                             SET @NUMERRORS=@NUMERRORS+@@ERROR;
-                            SET @NROUNICO_N=IDENT_CURRENT('SAITFL')
+                            SET @NROUNICO_N=SCOPE_IDENTITY()
             END
         ELSE
             BEGIN
@@ -230,7 +230,7 @@ IF @NUMERRORS>0
 ELSE
    COMMIT TRANSACTION ITEMFL;
 SELECT @NUMERRORS AS ERROR, ISNULL(@NROUNICO, 0) AS NROUNICO,ISNULL(@NROUNICO_N, 0) AS NROUNICO_N;"
-        ' @NROUNICO_N holds IDENT_CURRENT after the last insert, so when several rows are inserted
+        ' @NROUNICO_N holds SCOPE_IDENTITY after the last insert, so when several rows are inserted
         ' it reflects only the final one.
         CMD.CommandText = SQL
         CMD.Connection = cnn
@@ -260,13 +260,12 @@ SELECT @NUMERRORS AS ERROR, ISNULL(@NROUNICO, 0) AS NROUNICO,ISNULL(@NROUNICO_N,
     Public Sub ImportarItemsPpalClien(ByRef CodFacL_F As String, CodClie_F As String)
         Dim SQL As String
         Conexion()
-        ' This copies the batch's default rows (no customer) to the given customer. The NOT IN
-        ' subquery has no CodFacL filter, so any item the customer already holds in any batch is
-        ' skipped.
+        ' This copies the batch's default rows (no customer) to the given customer, skipping the
+        ' items that the customer already holds in this batch.
         SQL = "SET DATEFORMAT YMD;
     INSERT INTO SAITFL(CodFacL,EsServ,EsUnid,CodItem,Cantidad,Precio,EsExento,EsMonedaRef,PrecioFactor,Descto,CodTaxs,CodClie,UsaServ,CodMeca)
         SELECT CodFacL,EsServ,EsUnid,CodItem,Cantidad,Precio,EsExento,EsMonedaRef,PrecioFactor,Descto,CodTaxs,@CodClie,UsaServ,CodMeca FROM SAITFL
-    WHERE CodFacL=@CodFacL AND ISNULL(CodClie,'')='' AND (CodItem NOT IN(SELECT CodItem FROM SAITFL WHERE CodClie=@CodClie))"
+    WHERE CodFacL=@CodFacL AND ISNULL(CodClie,'')='' AND (CodItem NOT IN(SELECT CodItem FROM SAITFL WHERE CodClie=@CodClie AND CodFacL=@CodFacL))"
         Dim CMD As New SqlClient.SqlCommand(SQL, cnn)
         CMD.Parameters.AddWithValue("@CodClie", If(CodClie_F, ""))
         CMD.Parameters.AddWithValue("@CodFacL", If(CodFacL_F, ""))

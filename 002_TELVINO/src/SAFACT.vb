@@ -230,7 +230,8 @@ Module SAFACT
         ' quantities from SAITEMFAC, so they must run before its rows are deleted. Each line
         ' releases Cantidad*CantMayor, e.g. 3 * 12 = 36. SAPROD.Compro drops only for EsUnid=0
         ' lines. SAEXIS drops CantCom when EsUnid=0 or UnidCom when EsUnid=1, per location, and
-        ' service lines are skipped.
+        ' service lines are skipped. The lines are summed per product (and location) first, since
+        ' an UPDATE with a join changes each row only once.
         Dim query = "SET TRANSACTION ISOLATION LEVEL SERIALIZABLE
 BEGIN TRANSACTION VENTA
 SET DATEFORMAT YMD;
@@ -243,14 +244,15 @@ SET DATEFORMAT YMD;
                 SET @NumeroD=@NumeroDParam;
 IF @TipoFac='E' 
     BEGIN
-                UPDATE SAPROD SET Compro=Compro-(SI.Cantidad*SI.CantMayor) 
-                FROM SAPROD SP, SAITEMFAC SI WHERE (SP.CodProd=SI.CodItem) AND (SI.EsUnid=0) AND 
-                (SI.TipoFac=@TipoFac) AND (SI.NumeroD=@NumeroD) AND (SI.EsServ=0);
+                UPDATE SAPROD SET Compro=Compro-SI.Cant 
+                FROM SAPROD SP, (SELECT CodItem,SUM(Cantidad*CantMayor) Cant FROM SAITEMFAC WHERE (EsUnid=0) AND 
+                (TipoFac=@TipoFac) AND (NumeroD=@NumeroD) AND (EsServ=0) GROUP BY CodItem) SI WHERE (SP.CodProd=SI.CodItem);
                 SET @NUMERRORS=@NUMERRORS+@@ERROR;
-                UPDATE SAEXIS SET CantCom=CantCom-(case when si.esunid=0 then 1 else 0 end)*(SI.Cantidad*SI.CantMayor), 
-                UnidCom=UnidCom-(case when si.esunid=1 then 1 else 0 end)*(SI.Cantidad*SI.CantMayor) 
-                FROM SAEXIS SP, SAITEMFAC SI WHERE (SP.CodProd=SI.CodItem) AND (SI.CodUbic=SP.CodUbic) AND (SI.TipoFac=@TipoFac) AND 
-                (SI.NumeroD=@NumeroD) AND (SI.EsServ=0);
+                UPDATE SAEXIS SET CantCom=CantCom-SI.Cant, 
+                UnidCom=UnidCom-SI.Unid 
+                FROM SAEXIS SP, (SELECT CodItem,CodUbic,SUM((case when esunid=0 then 1 else 0 end)*(Cantidad*CantMayor)) Cant,
+                SUM((case when esunid=1 then 1 else 0 end)*(Cantidad*CantMayor)) Unid FROM SAITEMFAC WHERE (TipoFac=@TipoFac) AND 
+                (NumeroD=@NumeroD) AND (EsServ=0) GROUP BY CodItem,CodUbic) SI WHERE (SP.CodProd=SI.CodItem) AND (SI.CodUbic=SP.CodUbic);
                 SET @NUMERRORS=@NUMERRORS+@@ERROR;
                 DELETE FROM SAFACT WHERE (TipoFac=@TipoFac) And (NumeroD=@NumeroD)
                 SET @NUMERRORS=@NUMERRORS+@@ERROR;
@@ -324,15 +326,16 @@ SET DATEFORMAT YMD;
                 SET @NumeroD=@NumeroDParam;
 IF @TipoFac='E' 
     BEGIN
-                UPDATE SAPROD SET Compro=Compro-(SI.Cantidad*SI.CantMayor) 
-                FROM SAPROD SP, SAITEMFAC SI WHERE (SP.CodProd=SI.CodItem) AND (SI.EsUnid=0) AND 
-                (SI.TipoFac=@TipoFac) AND (SI.NumeroDL=@NumeroD) AND (SI.EsServ=0);
+                UPDATE SAPROD SET Compro=Compro-SI.Cant 
+                FROM SAPROD SP, (SELECT CodItem,SUM(Cantidad*CantMayor) Cant FROM SAITEMFAC WHERE (EsUnid=0) AND 
+                (TipoFac=@TipoFac) AND (NumeroDL=@NumeroD) AND (EsServ=0) GROUP BY CodItem) SI WHERE (SP.CodProd=SI.CodItem);
                 SET @NUMERRORS=@NUMERRORS+@@ERROR;
 
-                UPDATE SAEXIS SET CantCom=CantCom-(case when si.esunid=0 then 1 else 0 end)*(SI.Cantidad*SI.CantMayor), 
-                UnidCom=UnidCom-(case when si.esunid=1 then 1 else 0 end)*(SI.Cantidad*SI.CantMayor) 
-                FROM SAEXIS SP, SAITEMFAC SI WHERE (SP.CodProd=SI.CodItem) AND (SI.CodUbic=SP.CodUbic) AND (SI.TipoFac=@TipoFac) AND 
-                (SI.NumeroDL=@NumeroD) AND (SI.EsServ=0);
+                UPDATE SAEXIS SET CantCom=CantCom-SI.Cant, 
+                UnidCom=UnidCom-SI.Unid 
+                FROM SAEXIS SP, (SELECT CodItem,CodUbic,SUM((case when esunid=0 then 1 else 0 end)*(Cantidad*CantMayor)) Cant,
+                SUM((case when esunid=1 then 1 else 0 end)*(Cantidad*CantMayor)) Unid FROM SAITEMFAC WHERE (TipoFac=@TipoFac) AND 
+                (NumeroDL=@NumeroD) AND (EsServ=0) GROUP BY CodItem,CodUbic) SI WHERE (SP.CodProd=SI.CodItem) AND (SI.CodUbic=SP.CodUbic);
                 SET @NUMERRORS=@NUMERRORS+@@ERROR;
                 
                 DELETE FROM SAFACT WHERE (TipoFac=@TipoFac) And (NumeroDL=@NumeroD)

@@ -228,13 +228,13 @@ Module TipoDoc_Factura
                     					    '" & CodVend & "','" & CodUbic & "','" & Descrip & "','" & Direc1 & "','" & Direc2 & "','" & Telef & "','" & ID3 & "',
                                             '" & Coment1 & "','" & Coment2 & "','" & Coment3 & "','" & Coment4 & "','" & Coment5 & "','" & Coment6 & "','" & Coment7 & "','" & Coment8 & "','" & Coment9 & "','" & Coment10 & "');
                     					    SET @NUMERRORS=@NUMERRORS+@@ERROR;
-                                            SET @NROUNICOFAC=IDENT_CURRENT('SAFACT')
+                                            SET @NROUNICOFAC=SCOPE_IDENTITY()
                         INSERT INTO SAACXC (CodClie,NumeroD,CodSucu,CodUsua,CodEsta,TipoCxc,Document,CodFacL,NumeroDL,NroCtrol,Factor,CodOper,
                                             FechaT,FechaI,FechaE,FechaV,CodVend)
                                     VALUES ('" & CodClie & "',@NumeroD,@CODSUCU,'" & CodUsua & "','" & CodEsta & "','10',' ' + @NumeroD,'" & CodFacL & "','" & Documentos.NumeroDL & "','" & NroCtrol & "',@FACTOR,'" & CodOper & "',
                                             GETDATE(),'" & FechaI & "','" & FechaE & "','" & FechaV & "','" & CodVend & "');
                                             SET @NUMERRORS=@NUMERRORS+@@ERROR;
-                                            SET @NROUNICOCXC=IDENT_CURRENT('SAACXC');
+                                            SET @NROUNICOCXC=SCOPE_IDENTITY();
                                             SET @NUMERRORS=@NUMERRORS+@@ERROR;
 --------------------------------------------------------------------------------------------------------------------------------------------------------" & SQL_InsertTemp & "
                 UPDATE SAVEND WITH (ROWLOCK) SET FechaUV=@FECHACORTA WHERE (CodVend='" & CodVend & "');
@@ -251,30 +251,30 @@ Module TipoDoc_Factura
     SET @NUMERRORS=@NUMERRORS+@@ERROR;
 --------------------------------------------------------------------------------------------------------------------------------------------------------
     UPDATE SAACXC WITH (ROWLOCK) SET 
-      MontoMEx=  (SELECT ISNULL(SUM(TotalItem + IIF(@EsClieExento=1,0,MtoTax)),0)/@FACTOR FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac),
-      SaldoMEx=  (SELECT ISNULL(SUM(TotalItem + IIF(@EsClieExento=1,0,MtoTax)),0)/@FACTOR FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac),
-      MontoNeto= (SELECT ISNULL(SUM(TotalItem),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac),
-      MtoTax=    (SELECT ISNULL(SUM(IIF(@EsClieExento=1,0,MtoTax)),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac),
-      OrgTax=    (SELECT ISNULL(SUM(IIF(@EsClieExento=1,0,MtoTax)),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac),
-      Monto=     (SELECT ISNULL(SUM(TotalItem + IIF(@EsClieExento=1,0,MtoTax)),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac),
-      Saldo=     (SELECT ISNULL(SUM(TotalItem + IIF(@EsClieExento=1,0,MtoTax)),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac),
-      SaldoOrg=  (SELECT ISNULL(SUM(TotalItem + IIF(@EsClieExento=1,0,MtoTax)),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac),
-      BaseImpo=  (SELECT ISNULL(SUM(TotalItem),0) FROM SAITEMFAC WHERE EsExento=0 AND NumeroD=@NumeroD AND TipoFac=@TipoFac)
+      MontoMEx=  (SELECT ISNULL(SUM(TotalItem + IIF(@EsClieExento=1,0,MtoTax)),0)/@FACTOR FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU),
+      SaldoMEx=  (SELECT ISNULL(SUM(TotalItem + IIF(@EsClieExento=1,0,MtoTax)),0)/@FACTOR FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU),
+      MontoNeto= (SELECT ISNULL(SUM(TotalItem),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU),
+      MtoTax=    (SELECT ISNULL(SUM(IIF(@EsClieExento=1,0,MtoTax)),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU),
+      OrgTax=    (SELECT ISNULL(SUM(IIF(@EsClieExento=1,0,MtoTax)),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU),
+      Monto=     (SELECT ISNULL(SUM(TotalItem + IIF(@EsClieExento=1,0,MtoTax)),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU),
+      Saldo=     (SELECT ISNULL(SUM(TotalItem + IIF(@EsClieExento=1,0,MtoTax)),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU),
+      SaldoOrg=  (SELECT ISNULL(SUM(TotalItem + IIF(@EsClieExento=1,0,MtoTax)),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU),
+      BaseImpo=  (SELECT ISNULL(SUM(TotalItem),0) FROM SAITEMFAC WHERE EsExento=0 AND NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU)
     WHERE CodSucu=@CODSUCU AND NumeroD=@NumeroD AND TipoCxC='10' AND NroUnico=@NROUNICOCXC;
     SET @NUMERRORS=@NUMERRORS+@@ERROR;
 --------------------------------------------------------------------------------------------------------------------------------------------------------
     UPDATE SAFACT WITH (ROWLOCK) SET 
-      MontoMEx=  (SELECT ISNULL(SUM(TotalItem + IIF(@EsClieExento=1,0,MtoTax)),0)/@FACTOR FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac),
-      Monto=     (SELECT ISNULL(SUM(TotalItem),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac),
-      MtoTax=    (SELECT ISNULL(SUM(IIF(@EsClieExento=1,0,MtoTax)),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac),
-      DesctoP=   (SELECT ISNULL(SUM(Descto*Cantidad),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac),
-      TGravable= (SELECT ISNULL(SUM(TotalItem),0) FROM SAITEMFAC WHERE EsExento=0 AND NumeroD=@NumeroD AND TipoFac=@TipoFac),
-      TGravable0=(SELECT ISNULL(SUM(TotalItem),0) FROM SAITEMFAC WHERE EsExento=0 AND NumeroD=@NumeroD AND TipoFac=@TipoFac),
-      TExento=   (SELECT ISNULL(SUM(TotalItem),0) FROM SAITEMFAC WHERE EsExento=1 AND NumeroD=@NumeroD AND TipoFac=@TipoFac),
-      MtoTotal=  (SELECT ISNULL(SUM(TotalItem + IIF(@EsClieExento=1,0,MtoTax)),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac),
-      Credito=   (SELECT ISNULL(SUM(TotalItem + IIF(@EsClieExento=1,0,MtoTax)),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac),
-      TotalPrd=  (SELECT ISNULL(SUM(TotalItem),0) FROM SAITEMFAC WHERE EsServ=0 AND NumeroD=@NumeroD AND TipoFac=@TipoFac),
-      TotalSrv=  (SELECT ISNULL(SUM(TotalItem),0) FROM SAITEMFAC WHERE EsServ=1 AND NumeroD=@NumeroD AND TipoFac=@TipoFac)
+      MontoMEx=  (SELECT ISNULL(SUM(TotalItem + IIF(@EsClieExento=1,0,MtoTax)),0)/@FACTOR FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU),
+      Monto=     (SELECT ISNULL(SUM(TotalItem),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU),
+      MtoTax=    (SELECT ISNULL(SUM(IIF(@EsClieExento=1,0,MtoTax)),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU),
+      DesctoP=   (SELECT ISNULL(SUM(Descto*Cantidad),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU),
+      TGravable= (SELECT ISNULL(SUM(TotalItem),0) FROM SAITEMFAC WHERE EsExento=0 AND NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU),
+      TGravable0=(SELECT ISNULL(SUM(TotalItem),0) FROM SAITEMFAC WHERE EsExento=0 AND NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU),
+      TExento=   (SELECT ISNULL(SUM(TotalItem),0) FROM SAITEMFAC WHERE EsExento=1 AND NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU),
+      MtoTotal=  (SELECT ISNULL(SUM(TotalItem + IIF(@EsClieExento=1,0,MtoTax)),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU),
+      Credito=   (SELECT ISNULL(SUM(TotalItem + IIF(@EsClieExento=1,0,MtoTax)),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU),
+      TotalPrd=  (SELECT ISNULL(SUM(TotalItem),0) FROM SAITEMFAC WHERE EsServ=0 AND NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU),
+      TotalSrv=  (SELECT ISNULL(SUM(TotalItem),0) FROM SAITEMFAC WHERE EsServ=1 AND NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU)
     WHERE CodSucu=@CODSUCU AND NumeroD=@NumeroD AND TipoFac=@TipoFac;
     SET @NUMERRORS=@NUMERRORS+@@ERROR;
 --------------------------------------------------------------------------------------------------------------------------------------------------------

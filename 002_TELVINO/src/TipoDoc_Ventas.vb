@@ -227,20 +227,20 @@ Module TipoDoc_Ventas
                     					    @CodVend,@CodUbic,@Descrip,@Direc1,@Direc2,@Telef,@ID3,
                                             @Notas1,@Notas2,@Notas3,@Notas4,@Notas5,@Notas6,@Notas7,@Notas8,@Notas9,@Notas10);
                     					    SET @NUMERRORS=@NUMERRORS+@@ERROR;
-                                            SET @NROUNICOFAC=IDENT_CURRENT('SAFACT')
+                                            SET @NROUNICOFAC=SCOPE_IDENTITY()
 --------------------------------------------------------------------------------------------------------------------------------------------------------" & SQL_InsertTemp & "
     UPDATE SAFACT WITH (ROWLOCK) SET 
-      MontoMEx=  (SELECT ISNULL(SUM(TotalItem + IIF(@EsClieExento=1,0,MtoTax)),0)/@FACTOR FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac),
-      Monto=     (SELECT ISNULL(SUM(TotalItem),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac),
-      MtoTax=    (SELECT ISNULL(SUM(IIF(@EsClieExento=1,0,MtoTax)),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac),
-      DesctoP=   (SELECT ISNULL(SUM(Descto*Cantidad),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac),
-      TGravable= (SELECT ISNULL(SUM(TotalItem),0) FROM SAITEMFAC WHERE EsExento=0 AND NumeroD=@NumeroD AND TipoFac=@TipoFac),
-      TGravable0=(SELECT ISNULL(SUM(TotalItem),0) FROM SAITEMFAC WHERE EsExento=0 AND NumeroD=@NumeroD AND TipoFac=@TipoFac),
-      TExento=   (SELECT ISNULL(SUM(TotalItem),0) FROM SAITEMFAC WHERE EsExento=1 AND NumeroD=@NumeroD AND TipoFac=@TipoFac),
-      MtoTotal=  (SELECT ISNULL(SUM(TotalItem + IIF(@EsClieExento=1,0,MtoTax)),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac),
-      Credito=   (SELECT ISNULL(SUM(TotalItem + IIF(@EsClieExento=1,0,MtoTax)),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac),
-      TotalPrd=  (SELECT ISNULL(SUM(TotalItem),0) FROM SAITEMFAC WHERE EsServ=0 AND NumeroD=@NumeroD AND TipoFac=@TipoFac),
-      TotalSrv=  (SELECT ISNULL(SUM(TotalItem),0) FROM SAITEMFAC WHERE EsServ=1 AND NumeroD=@NumeroD AND TipoFac=@TipoFac)
+      MontoMEx=  (SELECT ISNULL(SUM(TotalItem + IIF(@EsClieExento=1,0,MtoTax)),0)/@FACTOR FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU),
+      Monto=     (SELECT ISNULL(SUM(TotalItem),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU),
+      MtoTax=    (SELECT ISNULL(SUM(IIF(@EsClieExento=1,0,MtoTax)),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU),
+      DesctoP=   (SELECT ISNULL(SUM(Descto*Cantidad),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU),
+      TGravable= (SELECT ISNULL(SUM(TotalItem),0) FROM SAITEMFAC WHERE EsExento=0 AND NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU),
+      TGravable0=(SELECT ISNULL(SUM(TotalItem),0) FROM SAITEMFAC WHERE EsExento=0 AND NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU),
+      TExento=   (SELECT ISNULL(SUM(TotalItem),0) FROM SAITEMFAC WHERE EsExento=1 AND NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU),
+      MtoTotal=  (SELECT ISNULL(SUM(TotalItem + IIF(@EsClieExento=1,0,MtoTax)),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU),
+      Credito=   (SELECT ISNULL(SUM(TotalItem + IIF(@EsClieExento=1,0,MtoTax)),0) FROM SAITEMFAC WHERE NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU),
+      TotalPrd=  (SELECT ISNULL(SUM(TotalItem),0) FROM SAITEMFAC WHERE EsServ=0 AND NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU),
+      TotalSrv=  (SELECT ISNULL(SUM(TotalItem),0) FROM SAITEMFAC WHERE EsServ=1 AND NumeroD=@NumeroD AND TipoFac=@TipoFac AND CodSucu=@CODSUCU)
     WHERE CodSucu=@CODSUCU AND NumeroD=@NumeroD AND TipoFac=@TipoFac;
     SET @NUMERRORS=@NUMERRORS+@@ERROR;
 --------------------------------------------------------------------------------------------------------------------------------------------------------
