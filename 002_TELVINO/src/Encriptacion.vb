@@ -88,7 +88,7 @@ Module Encriptacion
     ''' <param name="Input">String a encriptar</param>
     ''' <returns>String con el Input encriptado</returns>
     Public Function EncTo64(ByVal Input As String) As String
-        Return Convert.ToBase64String(Encoding.ASCII.GetBytes(Input))
+        Return Convert.ToBase64String(Encoding.UTF8.GetBytes(Input))
     End Function
     ''' <summary>
     ''' DesEncripta el String pasado de Base64 a Texto sin Schemas
@@ -98,7 +98,7 @@ Module Encriptacion
     Public Function DesTo64(ByVal Input As String) As String
         Try
             Dim data As Byte() = Convert.FromBase64String(Input)
-            Return Encoding.ASCII.GetString(data)
+            Return Encoding.UTF8.GetString(data)
         Catch ex As Exception
             Return Nothing
         End Try

@@ -6,6 +6,7 @@ Imports System.Threading
 Public Class Form10
     Dim DT_CLIENTES As New DataTable
     Dim DT_CLIENTESFL As New DataTable
+    Dim FuenteItems As Font
 
     Private Sub Form10_Load(sender As Object, e As EventArgs) Handles Me.Load
 
@@ -209,10 +210,12 @@ Public Class Form10
         DataItem.Columns("TotalItem").HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleRight
     End Sub
     ''' <summary>
-    ''' Overrides the grid's designer font with 7 points on every cell each time it is drawn.
+    ''' Overrides the grid's designer font with 7 points on every cell each time it is drawn. The
+    ''' 7-point font is made once.
     ''' </summary>
     Private Sub ServProd_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles DataItem.CellFormatting
-        e.CellStyle.Font = New Font(e.CellStyle.Font.Name, 7, FontStyle.Regular)
+        If FuenteItems Is Nothing Then FuenteItems = New Font(e.CellStyle.Font.Name, 7, FontStyle.Regular)
+        e.CellStyle.Font = FuenteItems
     End Sub
     Private Sub ComboBox1_SelectionChangeCommitted(sender As Object, e As EventArgs) Handles ComboBox1.SelectionChangeCommitted
         Label3.Focus()
