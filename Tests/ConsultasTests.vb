@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job T6: the public reads of the modules that no screen here calls, with no database behind them.
+''' The public reads of the modules that no screen here calls, with no database behind them.
 ''' </summary>
 Public Class ConsultasTests
     <Fact>

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job T5: the mail of each saved document and the print of the batch (Documentos), through
+''' The mail of each saved document and the print of the batch (Documentos), through
 ''' Enviar_Correo, ImprimirRPT, the report stand-in and the SMTP sink that Tests/run starts.
 ''' </summary>
 Public Class CorreoReportesTests

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Job T4: the delivery note, order and quote saves (TipoDoc_Ventas) as Form10's Button2 calls
+''' The delivery note, order and quote saves (TipoDoc_Ventas) as Form10's Button2 calls
 ''' them, with no database behind them.
 ''' </summary>
 Public Class TipoDocVentasTests
