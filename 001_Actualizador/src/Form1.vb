@@ -187,7 +187,7 @@ Public Class Form1
                     Texto1.Text = Format(100 / SizeFTP * (I + 1), "##0.##") & " % . . ." 'Porcentaje
                     ProgressBar1.Refresh()
                     ProgressBar1.Value = I + 1 'BARRA
-                    Dim Nombre As String = ListaArchivos.Item(I).ToString.TrimEnd(".") 'Nombre archivo
+                    Dim Nombre As String = ListaArchivos.Item(I).TrimEnd(".") 'Nombre archivo
                     If Nombre <> "" Then
 
                         'Ruta de archivos
@@ -195,9 +195,9 @@ Public Class Form1
                         Texto2.Refresh()
                         LogStatus(Texto2.Text)
 
-                        Dim YoarconLocal As String = RutaLoc & Nombre
-                        Dim YoarconDest As String = RutaDes & Nombre
-                        Dim YoarconWeb As String = RutaWeb & Nombre
+                        Dim ArchivoLocal As String = RutaLoc & Nombre
+                        Dim ArchivoDest As String = RutaDes & Nombre
+                        Dim ArchivoWeb As String = RutaWeb & Nombre
 
 
                         'Condicion para excluir Ejecutable
@@ -208,11 +208,11 @@ Public Class Form1
 
 
                         'Si el archivo existe y no existe en el que se va a ejecutar lo copia 
-                        If System.IO.File.Exists(YoarconLocal) And Nombre <> Fichero And Nombre <> Fichero_Cnf And Nombre <> Actua And Nombre <> Actua_Cnf Then
-                            My.Computer.FileSystem.CopyFile(YoarconLocal, YoarconDest)
+                        If System.IO.File.Exists(ArchivoLocal) And Nombre <> Fichero And Nombre <> Fichero_Cnf And Nombre <> Actua And Nombre <> Actua_Cnf Then
+                            My.Computer.FileSystem.CopyFile(ArchivoLocal, ArchivoDest)
                         Else
                             My.Computer.FileSystem.CreateDirectory(RutaDes)
-                            Descarga.DownloadFile(YoarconWeb, YoarconDest)
+                            Descarga.DownloadFile(ArchivoWeb, ArchivoDest)
                         End If
                     End If
 
@@ -348,7 +348,7 @@ Public Class Form1
 
             Return ""
         Catch ex As Exception
-            Return "Error creando acceso directo . . ." & vbCrLf & ex.Message.ToString
+            Return "Error creando acceso directo . . ." & vbCrLf & ex.Message
 
         End Try
     End Function
@@ -375,7 +375,6 @@ Public Class Form1
 
     Public Sub CentrarPanel()
         Dim W As Integer = Panel1.Size.Width
-        Dim H As Integer = Panel1.Size.Height
 
         Dim VAR As Integer = NH - 18
 
