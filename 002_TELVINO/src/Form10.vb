@@ -213,7 +213,7 @@ Public Class Form10
     ''' Overrides the grid's designer font with 7 points on every cell each time it is drawn. The
     ''' 7-point font is made once.
     ''' </summary>
-    Private Sub ServProd_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles DataItem.CellFormatting
+    Private Sub DataItem_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles DataItem.CellFormatting
         If FuenteItems Is Nothing Then FuenteItems = New Font(e.CellStyle.Font.Name, 7, FontStyle.Regular)
         e.CellStyle.Font = FuenteItems
     End Sub

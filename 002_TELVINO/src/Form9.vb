@@ -10,7 +10,7 @@ Public Class Form9
         Me.Close()
     End Sub
 
-    Private Sub Button1_Click_1(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         BotonPres = "Seleccion"
         Me.Close()
     End Sub

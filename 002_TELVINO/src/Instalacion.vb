@@ -122,7 +122,7 @@ Module Instalacion
 
     Public Sub CrearDirectorios()
         CrearDirectorioConexiones()
-        CrearDierctDllReport()
+        CrearDirectorioReportes()
 
     End Sub
 
@@ -130,7 +130,7 @@ Module Instalacion
     ''' Creates the folder of the report files and, inside it, the folder of the mail attachments.
     ''' Existing folders and their files are kept.
     ''' </summary>
-    Public Sub CrearDierctDllReport()
+    Public Sub CrearDirectorioReportes()
         Try
             My.Computer.FileSystem.CreateDirectory(RutReportes)
             My.Computer.FileSystem.CreateDirectory(RutReportEmail)

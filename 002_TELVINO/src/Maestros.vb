@@ -36,10 +36,10 @@ Module Maestros
             ' If() keeps the parameter value from being Nothing when the caller passes Nothing.
             cmd.Parameters.AddWithValue("@CodVend", If(CodVend_F, ""))
             If cmd.ExecuteNonQuery Then
-                Using tblNiveles As DataTable = New DataTable
-                    Using cdaNiveles = New SqlClient.SqlDataAdapter(cmd)
-                        cdaNiveles.Fill(tblNiveles)
-                        Return tblNiveles
+                Using tblVendedores As DataTable = New DataTable
+                    Using cdaVendedores = New SqlClient.SqlDataAdapter(cmd)
+                        cdaVendedores.Fill(tblVendedores)
+                        Return tblVendedores
                     End Using
                 End Using
             End If
@@ -110,10 +110,10 @@ Module Maestros
             cmd.Parameters.AddWithValue("@Filtro", Filtro_F & "%")
             cmd.Parameters.AddWithValue("@CodOper", If(CodOper_F, ""))
             If cmd.ExecuteNonQuery Then
-                Using tblZonas As DataTable = New DataTable
-                    Using cdaZonas = New SqlClient.SqlDataAdapter(cmd)
-                        cdaZonas.Fill(tblZonas)
-                        Return tblZonas
+                Using tblOperaciones As DataTable = New DataTable
+                    Using cdaOperaciones = New SqlClient.SqlDataAdapter(cmd)
+                        cdaOperaciones.Fill(tblOperaciones)
+                        Return tblOperaciones
                     End Using
                 End Using
             End If
@@ -250,10 +250,10 @@ Module Maestros
                 cmd.Parameters.AddWithValue("@CodInst" & i.ToString(), Instancias(i))
             Next
             If cmd.ExecuteNonQuery Then
-                Using tblProductos As DataTable = New DataTable
-                    Using cdaProductos = New SqlClient.SqlDataAdapter(cmd)
-                        cdaProductos.Fill(tblProductos)
-                        Return tblProductos
+                Using tblServicios As DataTable = New DataTable
+                    Using cdaServicios = New SqlClient.SqlDataAdapter(cmd)
+                        cdaServicios.Fill(tblServicios)
+                        Return tblServicios
                     End Using
                 End Using
             End If
