@@ -124,7 +124,6 @@ Module Conex
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error al crear directorio de conexiones", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
-        coma = "|"
     End Sub
     ''' <summary>
     ''' Resets Status to "0" on every TELVINO row, and saves rows of other App values unchanged. A
@@ -320,7 +319,7 @@ Module Conex
                     If cc <= DataTable.Columns.Count - 1 Then
                         dr(cc) = Encriptacion.Desencriptar(lines(rr).Split("|"c)(cc))
                     Else
-                        Throw New Exception("El número de columnas en fila " & rr + 0 & "es mayor que la cantidad de columnas en el encabezado.")
+                        Throw New Exception("El número de columnas en fila " & rr & "es mayor que la cantidad de columnas en el encabezado.")
                     End If
                 Next
                 DataTable.Rows.Add(dr)
@@ -702,9 +701,7 @@ Module Conex
                     Formulario.Refresh()
                     Dim dr1 As SqlDataReader = cmd1.ExecuteReader()
                     ' Se comprueba si se encontró el registro
-                    If dr1.Read() Then
-                        Cadena = Cadena
-                    Else
+                    If Not dr1.Read() Then
                         Cadena = Nothing
                     End If
                 End If

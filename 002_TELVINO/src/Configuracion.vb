@@ -55,7 +55,7 @@ IF NOT EXISTS(SELECT * FROM TELVINOConfig WHERE IdConf=1)
         Try
             Conexion()
             cmd = New SqlClient.SqlCommand("SELECT * FROM TELVINOConfig WHERE IdConf=1")
-            cmd.Connection = (cnn)
+            cmd.Connection = cnn
             ' For a SELECT, SqlCommand.ExecuteNonQuery returns -1, which counts as True, so the
             ' table is filled whenever the query succeeds.
             If cmd.ExecuteNonQuery Then

@@ -142,8 +142,7 @@ Public Class Form10
 
             For Each column As DataGridViewColumn In DataItem.Columns
                 column.SortMode = DataGridViewColumnSortMode.NotSortable
-                Dim ColNom = column.Name
-                Select Case ColNom
+                Select Case column.Name
                     Case "CodItem", "Descrip1", "Cantidad", "PriceO", "Descto", "MtoTax", "TotalItem"
                         column.Visible = True
                     Case Else
@@ -178,8 +177,7 @@ Public Class Form10
 
             For Each column As DataGridViewColumn In DataItem.Columns
                 column.SortMode = DataGridViewColumnSortMode.NotSortable
-                Dim ColNom = column.Name
-                Select Case ColNom
+                Select Case column.Name
                     Case "CodClie", "CodItem", "Descrip1", "Cantidad", "PriceO", "Descto", "MtoTax", "TotalItem"
                         column.Visible = True
                     Case Else
@@ -298,7 +296,7 @@ Public Class Form10
             If ComboBox3.Text <> "Seleccione" Then
                 ' A new item goes to the client of the selected row. In per-client mode it cannot
                 ' be added without a row; in recurring mode it is added with an empty client.
-                Dim ClieActi = CType(DataItem.CurrentRow, DataGridViewRow)
+                Dim ClieActi = DataItem.CurrentRow
 
                 If ClieActi IsNot Nothing Then
                     CodClie = ClieActi.Cells("CodClie").FormattedValue
@@ -364,10 +362,9 @@ Public Class Form10
                     ' the table MostrarProdServFacL returns. Precio goes in twice, in two
                     ' different positions.
                     TryCast(DataItem.DataSource, DataTable).Rows.Add(CodClie, CodItem, Descrip1, Descrip2, Descrip3, "", "", "", "", "", "", "", CodMeca, "", Refere, Cantidad, UndItem, ExisItem, ExisUnd, PrecioI1, CostItem, Precio, MtoTaxs, Precio, Descto, MtoTotx, TotaItem, CodTaxs, EsServ, EsUnid, EsExento, UsaServ, DEsComp, 0, NroItemA, CodFacL)
-                    Dim direction As ListSortDirection = ListSortDirection.Descending
                     ' Sorting by client moves the new row next to its client's rows, so it has to
                     ' be found again by item code and number.
-                    DataItem.Sort(DataItem.Columns("CodClie"), direction)
+                    DataItem.Sort(DataItem.Columns("CodClie"), ListSortDirection.Descending)
 
                     PosicionarFilaDG_2("CodItem", "NroUnico", CodItem, CStr(NroItemA), DataItem)
                 End If
@@ -393,7 +390,7 @@ Public Class Form10
 
         ' The ten description cells travel to Form11 through the shared Descrip1..Descrip10 and
         ' are written back with whatever the dialog leaves in them.
-        Dim ClieActi = CType(DataItem.CurrentRow, DataGridViewRow)
+        Dim ClieActi = DataItem.CurrentRow
         If ClieActi IsNot Nothing Then
             '---------------------------------------------------------------------------
             BotonPres = "Detalle"
@@ -480,8 +477,6 @@ Public Class Form10
             '--------------------------------------------------------------------------------
             '   TOTALIZAR DOCUMENTO 
             '------------------------------------------------------------------------------------------
-            Dim dataTable As New DataTable
-            dataTable = DataItem.DataSource
             '-----------------------------------------------------------------------------------
             Dim Resultado = -1
             If TipoFac = "A" Then
@@ -516,8 +511,8 @@ Public Class Form10
 
         For Each column As DataColumn In DT_CLIENTES.Columns
             ' Only column names are copied, so every column in these tables holds text.
-            DT_CLIE_AUX.Columns.Add(column.ColumnName.ToString)
-            DT_C.Columns.Add(column.ColumnName.ToString)
+            DT_CLIE_AUX.Columns.Add(column.ColumnName)
+            DT_C.Columns.Add(column.ColumnName)
         Next
 
         '-----------------------------------------------------------------------------------------
@@ -594,7 +589,6 @@ Public Class Form10
     End Sub
     Private Sub Button4_Click(sender As Object, e As EventArgs) Handles Button4.Click
         If DataItem.RowCount > 0 Then
-            Dim row = CType(DataItem.CurrentRow, DataGridViewRow)
             ' Removal depends on the first row having an item code, not the selected row.
             If DataItem.Rows(0).Cells("CodItem").FormattedValue.ToString <> "" Then
                 DataItem.Rows.Remove(DataItem.CurrentRow)

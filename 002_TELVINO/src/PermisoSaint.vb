@@ -118,7 +118,6 @@ Module PermisoSaint
     End Sub
 
     Public Function MostrarPermisosUsuaDocSaint(ByRef CodNivl_F As String, ByVal Modulo_F As String, ByVal Parametro_F As String) As DataTable
-        Dim sqlPerm As String
         Dim filtrNivl As String = ""
         Dim filtrModulo As String = ""
         Dim filtrParamto As String = ""

@@ -284,7 +284,6 @@ SELECT @NUMERRORS AS ERROR,@NROFACT AS NROFACT;"
             If reader.Read Then
                 ' ERROR comes back as text and is converted to Integer on assignment.
                 NroError = reader.Item("ERROR").ToString()
-                Dim NROFACT = reader.Item("NROFACT").ToString()
             End If
 
             If NroError > 0 Then
@@ -371,7 +370,6 @@ SELECT @NUMERRORS AS ERROR,@NROFACT AS NROFACT;"
             Dim reader As SqlDataReader = comando.ExecuteReader
             If reader.Read Then
                 NroError = reader.Item("ERROR").ToString()
-                Dim NROFACT = reader.Item("NROFACT").ToString()
             End If
 
             If NroError > 0 Then

@@ -48,7 +48,6 @@ Module TipoDoc_Factura
                 Dim FechaV As String = Documentos.FechaV
                 Dim Factor As String = Replace(Documentos.TasaSaint, ",", ".")
                 Dim CodUsua As String = My.Settings.CodUsua
-                Dim DesUsua As String = CadSQL(My.Settings.DesUsua)
                 Dim CodEsta As String = Conex.Estacion
                 Dim CodOper As String = Documentos.CodOper
                 Dim CodVend As String = Documentos.CodVend
