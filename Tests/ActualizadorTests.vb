@@ -59,7 +59,7 @@ Public Class ActualizadorTests
         Assert.Contains("Descarga completada", File.ReadAllText(Nueva & "LogAactualizacion.txt"))
         Assert.Contains("TargetPath=C:\DMX\TELVINO_V_1.2.6\TELVINO.exe", File.ReadAllText("C:/Users/" & Environment.UserName & "/Desktop/TELVINO.lnk"))
         Assert.True(F.IsDisposed)
-        Assert.True(Esperar(Function() File.Exists("arrancado.txt")))
+        Assert.True(Esperar(Function() File.Exists("arrancado.txt") AndAlso File.ReadAllText("arrancado.txt") <> ""))
         Assert.Equal(Path.GetFullPath(Nueva), File.ReadAllText("arrancado.txt"))
     End Sub
 
@@ -147,7 +147,7 @@ Public Class ActualizadorTests
         Using F As New Actualizador.Form1
             Clic(F.Label2)
         End Using
-        Assert.True(Esperar(Function() File.Exists("xdg-open.log")))
+        Assert.True(Esperar(Function() File.Exists("xdg-open.log") AndAlso File.ReadAllText("xdg-open.log") <> ""))
         Assert.Equal("http://www.updates.example/file/Installer_TELVINO.msi", File.ReadAllText("xdg-open.log").Trim())
     End Sub
 
